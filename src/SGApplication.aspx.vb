@@ -110,7 +110,7 @@ Public Class SG_SGApplication
                 For Each dr As DataRow In ds.Tables("Account").Rows
                     If CInt(dr("accountid")) = HostAccountId Then
                         If ds.Tables.Count > 0 Then
-                            uxApplicantAccNo.SelectedItem.Text = ds.Tables("Account").Rows(0)("AccountNumberWithHead")
+                            uxApplicantAccNo.SelectedItem.Text = dr("AccountNumberWithHead")
                         End If
                     End If
                 Next
@@ -361,7 +361,7 @@ Public Class SG_SGApplication
                     End If
 
                     If Not String.IsNullOrEmpty(dt.Rows(0).Item("GoodsCurrency").ToString()) Then
-                        uxGoodsCurrency.SelectedItem.Text = dt.Rows(0).Item("GoodsCurrency").ToString()
+                        uxGoodsCurrency.SelectedIndex = uxGoodsCurrency.Items.IndexOf(uxGoodsCurrency.Items.FindByText(dt.Rows(0).Item("GoodsCurrency").ToString()))
                     Else
                         uxGoodsCurrency.SelectedIndex = 0
                     End If

@@ -16,6 +16,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class sg_sgapplication_aspx
         Inherits Global.SG_SGApplication
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Set once per application domain, after the dependency list is built. Every later
@@ -24,66 +25,9 @@ Namespace ASP
         Private Shared initialized As Boolean
         Private Shared fileDependencies As Object
 
-        ''' <summary>
-        ''' The Build functions below fill these fields, each one right after creating the control.
-        ''' A field therefore always refers to the instance that is in the tree. Because the fields
-        ''' are WithEvents, handlers declared with Handles on them are attached when the field is
-        ''' assigned.
-        ''' </summary>
-        Protected WithEvents uxLC As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxSG As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxBG As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxValidationSummary As Global.System.Web.UI.WebControls.ValidationSummary
-        Protected WithEvents uxlSGApplicationId As Global.System.Web.UI.WebControls.Label
-        Protected WithEvents uxSGApplicationNo As Global.System.Web.UI.WebControls.Label
-        Protected WithEvents uxApplicantAccNo As Global.System.Web.UI.WebControls.DropDownList
-        Protected WithEvents uxApplicantName As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvApplicantName As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxApplicantAddress As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvApplicantAddress As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxCustomerRefNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvCustomerRefNo As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxApplicantContactNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxShipperName As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvShipperName As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxShippingCompanyName As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvShippingCompanyName As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxConsigneeName As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvConsigneeName As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxConsigneeAddress As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvConsigneeAddress As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxBillOfLadingNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvBillOfLadingNo As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxVesselName As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvVesselName As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxVoyageFlightNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvVoyageFlightNo As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxGoodsDescription As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvGoodsDescription As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxGoodsQty As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvGoodsQty As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxGoodsAmount As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxvGoodsAmount As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxGoodsCurrency As Global.System.Web.UI.WebControls.DropDownList
-        Protected WithEvents uxvGoodsCurrency As Global.System.Web.UI.WebControls.RequiredFieldValidator
-        Protected WithEvents uxPlaceOfLoading As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxPlaceOfDischarge As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxRBIsLetterOfCredit As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxTXTIsLetterOfCredit As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxRBIsCollectionBillNo As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxTXTIsCollectionBillNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxRBIsOtherRefNo As Global.System.Web.UI.WebControls.RadioButton
-        Protected WithEvents uxTXTIsOtherRefNo As Global.System.Web.UI.WebControls.TextBox
-        Protected WithEvents uxSave As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxUpdate As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxDelete As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxSearch As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxCancel As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxMainView As Global.System.Web.UI.WebControls.View
-        Protected WithEvents uxSGApplicationGrid As Global.System.Web.UI.WebControls.GridView
-        Protected WithEvents uxBack As Global.System.Web.UI.WebControls.Button
-        Protected WithEvents uxSearchView As Global.System.Web.UI.WebControls.View
-        Protected WithEvents uxSGApplicationMV As Global.System.Web.UI.WebControls.MultiView
+        ' The Build functions below fill the WithEvents control fields that SG_SGApplication
+        ' declares, each one right after creating the control, so the handlers declared there
+        ' with Handles are attached when the field is assigned.
 
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/SG/SGApplication.aspx"
@@ -1351,6 +1295,8 @@ Namespace ASP
             ' is built is early enough.
             target.MasterPageFile = "~/HelpDesk.master"
             target.Title = "Untitled Page"
+            ' Mono's RadioButton validates the event even when its group was not posted.
+            target.EnableEventValidation = False
             ' Theme skins are applied later, during init, and override the property values set in
             ' the Build functions. The ApplyStyleSheetSkin calls act only on a StyleSheetTheme,
             ' and none is set here.

@@ -53,6 +53,14 @@ Namespace MelleLio.WsHelpDesk.Proxy
             Return Applications.Select(String.Format(Globalization.CultureInfo.InvariantCulture, filter, values))
         End Function
 
+        Private Shared Function CopyOf(ByVal rows As DataRow()) As DataTable
+            Dim result As DataTable = Applications.Clone()
+            For Each row As DataRow In rows
+                result.ImportRow(row)
+            Next
+            Return result
+        End Function
+
         Public Function BindCurrency() As DataSet
             SyncLock Applications
                 Return AsDataSet(Currencies.Copy())
@@ -106,21 +114,14 @@ Namespace MelleLio.WsHelpDesk.Proxy
 
         Public Function SearchSGApplication(ByVal accountId As Integer, ByVal orgElementId As Integer) As DataSet
             SyncLock Applications
-                Dim result As DataTable = Applications.Clone()
-                For Each row As DataRow In FindApplications("AccountId = {0} AND OrgElementId = {1}", accountId, orgElementId)
-                    result.ImportRow(row)
-                Next
-                Return AsDataSet(result.DefaultView.ToTable("SGApplication", False, SearchColumns))
+                Dim found As DataTable = CopyOf(FindApplications("AccountId = {0} AND OrgElementId = {1}", accountId, orgElementId))
+                Return AsDataSet(found.DefaultView.ToTable("SGApplication", False, SearchColumns))
             End SyncLock
         End Function
 
         Public Function LoadSGApplication(ByVal sgApplicationId As Integer, ByVal orgElementId As Integer) As DataSet
             SyncLock Applications
-                Dim result As DataTable = Applications.Clone()
-                For Each row As DataRow In FindApplications("SGApplicationId = {0} AND OrgElementId = {1}", sgApplicationId, orgElementId)
-                    result.ImportRow(row)
-                Next
-                Return AsDataSet(result)
+                Return AsDataSet(CopyOf(FindApplications("SGApplicationId = {0} AND OrgElementId = {1}", sgApplicationId, orgElementId)))
             End SyncLock
         End Function
 

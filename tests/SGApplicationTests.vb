@@ -4,6 +4,8 @@
 ''' </summary>
 Public Class SGApplicationTests
 
+    Private Shared ReadOnly Products As String() = {"uxLC", "uxSG", "uxBG"}
+
     Private Shared Function NewApplication(ByVal refNo As String) As String()
         Return {"uxApplicantName=Ann O'Neil", "uxApplicantAddress=1 Quay Road" & vbLf & "Port Town", "uxCustomerRefNo=" & refNo,
             "uxApplicantContactNo=555 0100", "uxShipperName=Blue Lines", "uxShippingCompanyName=Sea Freight",
@@ -53,7 +55,7 @@ Public Class SGApplicationTests
         Assert.False(page.IsEnabled("uxDelete"))
         Assert.Contains("return confirm(", page.Tag("uxDelete"))
         Assert.Null(page.Tag("uxlSGApplicationId"))
-        Assert.True({"uxLC", "uxSG", "uxBG"}.All(AddressOf page.IsEnabled))
+        Assert.True(Products.All(AddressOf page.IsEnabled))
         Dim currencies As List(Of String) = page.OptionTexts("uxGoodsCurrency")
         Assert.Equal("Select", currencies(0))
         Assert.Contains("EUR", currencies)
@@ -113,7 +115,7 @@ Public Class SGApplicationTests
         Assert.Matches("^SGApplication\.aspx\?openmode=select&sgid=\d+$", row(0))
         Assert.Equal({"Ann O'Neil", refNo, "1234.50", "EUR", "DOC-" & refNo}.ToList(),
                      {row(2), row(4), row(8), row(9), row(10)}.ToList())
-        Assert.False({"uxLC", "uxSG", "uxBG"}.Any(AddressOf page.IsEnabled))
+        Assert.False(Products.Any(AddressOf page.IsEnabled))
     End Sub
 
     <Fact>
@@ -143,11 +145,11 @@ Public Class SGApplicationTests
     Public Sub J06_Back_ReturnsToFormWithRadiosForItsState()
         Dim page As SitePage = New SitePage().Open().Click("uxSearch").Click("uxBack")
         Assert.NotNull(page.Tag("uxSave"))
-        Assert.True({"uxLC", "uxSG", "uxBG"}.All(AddressOf page.IsEnabled))
+        Assert.True(Products.All(AddressOf page.IsEnabled))
 
         OpenStored(page, SaveNew(page)).Click("uxSearch").Click("uxBack")
         Assert.NotNull(page.Tag("uxlSGApplicationId"))
-        Assert.False({"uxLC", "uxSG", "uxBG"}.Any(AddressOf page.IsEnabled))
+        Assert.False(Products.Any(AddressOf page.IsEnabled))
     End Sub
 
     <Fact>
@@ -167,7 +169,7 @@ Public Class SGApplicationTests
         Assert.Contains(">" & sgid & "<", page.Html.Substring(page.Html.IndexOf(page.Tag("uxSGApplicationNo"))))
         Assert.False(page.IsEnabled("uxSave"))
         Assert.True(page.IsEnabled("uxUpdate") AndAlso page.IsEnabled("uxDelete"))
-        Assert.False({"uxLC", "uxSG", "uxBG"}.Any(AddressOf page.IsEnabled))
+        Assert.False(Products.Any(AddressOf page.IsEnabled))
     End Sub
 
     <Fact>
@@ -204,7 +206,7 @@ Public Class SGApplicationTests
         Assert.True(page.IsEnabled("uxSave"))
         Assert.False(page.IsEnabled("uxUpdate") OrElse page.IsEnabled("uxDelete"))
         Assert.Null(page.Tag("uxlSGApplicationId"))
-        Assert.True({"uxLC", "uxSG", "uxBG"}.All(AddressOf page.IsEnabled))
+        Assert.True(Products.All(AddressOf page.IsEnabled))
     End Sub
 
     <Fact>

@@ -96,15 +96,21 @@ Public Class SitePage
         Return Not Tag(id).Contains("disabled=")
     End Function
 
-    Public Function OptionTexts(ByVal id As String) As List(Of String)
+    ''' <summary>A list's options: group 1 their attributes, group 2 their text.</summary>
+    Private Function Options(ByVal id As String) As List(Of Match)
         Dim list As String = Regex.Match(Html, "id=""ctl00_CPH_HelpDesk_" & id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
-        Return Regex.Matches(list, "<option[^>]*>([^<]*)</option>").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToList()
+        Return Regex.Matches(list, "<option([^>]*)>([^<]*)</option>").ToList()
     End Function
 
+    Public Function OptionTexts(ByVal id As String) As List(Of String)
+        Return Options(id).Select(Function(m) WebUtility.HtmlDecode(m.Groups(2).Value)).ToList()
+    End Function
+
+    ''' <summary>The option a browser shows: the selected one, else the first.</summary>
     Public Function SelectedOptionText(ByVal id As String) As String
-        Dim list As String = Regex.Match(Html, "id=""ctl00_CPH_HelpDesk_" & id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
-        Dim chosen As Match = Regex.Match(list, "<option selected=""selected""[^>]*>([^<]*)</option>")
-        Return WebUtility.HtmlDecode(If(chosen.Success, chosen, Regex.Match(list, "<option[^>]*>([^<]*)</option>")).Groups(1).Value)
+        Dim all As List(Of Match) = Options(id)
+        Dim chosen As Match = If(all.FirstOrDefault(Function(m) m.Groups(1).Value.Contains("selected=")), all(0))
+        Return WebUtility.HtmlDecode(chosen.Groups(2).Value)
     End Function
 
     ''' <summary>The messages the page shows as browser alerts, as the user reads them.</summary>

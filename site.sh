@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts (or, with "stop", stops) the site: fastcgi-mono-server4 behind nginx, both on 127.0.0.1.
 # The web root is src/, built here into src/bin. PORT picks the address's port (8080).
+# On first use it installs, as root, the Debian packages the site needs.
 set -e
 root="$(cd "$(dirname "$0")" && pwd)"
 run="$root/.run"
@@ -12,6 +13,11 @@ stop() {
 }
 if [ "$1" = stop ]; then stop; exit 0; fi
 stop
+packages="mono-fastcgi-server4 mono-mcs nginx curl"
+if ! dpkg -s $packages > /dev/null 2>&1; then
+  apt-get update >&2
+  DEBIAN_FRONTEND=noninteractive apt-get install -y $packages >&2
+fi
 dotnet build "$root/src/App.vbproj" -nologo -v q
 mkdir -p "$run"
 cat > "$run/nginx.conf" <<CONF

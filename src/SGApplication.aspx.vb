@@ -106,11 +106,13 @@ Public Class SG_SGApplication
                 End If
                 'Below code is to enable applicant account field as INH Customer
                 Dim ds As DataSet = Session("HelpDesk_AccountList")
+                uxApplicantAccNo.DataSource = ds.Tables("Account")
+                uxApplicantAccNo.DataBind()
                 Dim HostAccountId As Integer = ds.Tables(0).Rows(0)("HostAccountId")
                 For Each dr As DataRow In ds.Tables("Account").Rows
                     If CInt(dr("accountid")) = HostAccountId Then
                         If ds.Tables.Count > 0 Then
-                            uxApplicantAccNo.SelectedItem.Text = dr("AccountNumberWithHead")
+                            uxApplicantAccNo.SelectedValue = dr("accountid")
                         End If
                     End If
                 Next
@@ -162,8 +164,8 @@ Public Class SG_SGApplication
     End Sub
 
     Private Sub BindCurrency()
+        Dim client As New RequestClient
         Try
-            Dim client As New RequestClient
             uxGoodsCurrency.DataSource = Nothing
             Dim ds As DataSet = client.BindCurrency()
 
@@ -175,8 +177,10 @@ Public Class SG_SGApplication
                     uxGoodsCurrency.DataBind()
                 End If
             End If
-            client.Close()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            client.Close()
         End Try
     End Sub
 
@@ -199,6 +203,7 @@ Public Class SG_SGApplication
                                             uxShipperName.Text, uxConsigneeName.Text, uxConsigneeAddress.Text, uxBillOfLadingNo.Text, uxVesselName.Text, uxVoyageFlightNo.Text, uxShipmentDate.Text, uxShippingCompanyName.Text, uxGoodsDescription.Text, _
                                             uxGoodsQty.Text, uxGoodsAmount.Text, uxGoodsCurrency.Text, uxPlaceOfLoading.Text, uxPlaceOfDischarge.Text, uxTXTIsCollectionBillNo.Text, uxTXTIsLetterOfCredit.Text, uxTXTIsOtherRefNo.Text, _
                                             Bank.SessionHelper.User.UserId, Bank.SessionHelper.SelectedAccountOrgElementId)
+            client.Close()
 
             If (SGId = 0) Then
                 MessageBox.Show("Record saved successfully.")
@@ -231,6 +236,7 @@ Public Class SG_SGApplication
                                                 uxShipperName.Text, uxConsigneeName.Text, uxConsigneeAddress.Text, uxBillOfLadingNo.Text, uxVesselName.Text, uxVoyageFlightNo.Text, uxShipmentDate.Text, uxShippingCompanyName.Text, uxGoodsDescription.Text, _
                                                 uxGoodsQty.Text, uxGoodsAmount.Text, uxGoodsCurrency.Text, uxPlaceOfLoading.Text, uxPlaceOfDischarge.Text, uxTXTIsCollectionBillNo.Text, uxTXTIsLetterOfCredit.Text, uxTXTIsOtherRefNo.Text, _
                                                 Bank.SessionHelper.User.UserId, Bank.SessionHelper.SelectedAccountOrgElementId)
+                client.Close()
 
                 If (_SGId = 0) Then
                     MessageBox.Show("Record saved successfully.")
@@ -253,6 +259,7 @@ Public Class SG_SGApplication
         Try
             Dim client As RequestClient = New RequestClient()
             ds = client.SearchSGApplication(Session("helpdesk_AccountId"), Bank.SessionHelper.SelectedAccountOrgElementId)
+            client.Close()
             If ds IsNot Nothing Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     uxSGApplicationGrid.DataSource = ds
@@ -274,6 +281,7 @@ Public Class SG_SGApplication
             If Not (Request.QueryString("sgid") Is Nothing) Then
                 Dim client As RequestClient = New RequestClient()
                 _ds = client.LoadSGApplication(Request.QueryString("sgid"), Bank.SessionHelper.SelectedAccountOrgElementId)
+                client.Close()
                 If _ds IsNot Nothing Then
                     Dim dt As DataTable = _ds.Tables(0)
 
@@ -418,6 +426,7 @@ Public Class SG_SGApplication
             If Not (Request.QueryString("sgid") Is Nothing) Then
                 Dim Client As RequestClient = New RequestClient()
                 Client.DeleteSGApplication(Request.QueryString("sgid"), Bank.SessionHelper.SelectedAccountOrgElementId)
+                Client.Close()
 
             End If
             MessageBox.Show("Record deleted successfully.")

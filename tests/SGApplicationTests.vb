@@ -59,7 +59,8 @@ Public Class SGApplicationTests
         Dim currencies As List(Of String) = page.OptionTexts("uxGoodsCurrency")
         Assert.Equal("Select", currencies(0))
         Assert.Contains("EUR", currencies)
-        Assert.Equal({"CUR-0001002 Current"}, page.OptionTexts("uxApplicantAccNo"))
+        Assert.Equal({"Select", "SAV-0001001 Savings", "CUR-0001002 Current"}, page.OptionTexts("uxApplicantAccNo"))
+        Assert.Equal("CUR-0001002 Current", page.SelectedOptionText("uxApplicantAccNo"))
         Assert.Empty(page.Alerts())
     End Sub
 
@@ -79,7 +80,8 @@ Public Class SGApplicationTests
         Dim refNo As String = SaveNew(page, "CollectionBillNo")
         Assert.Equal("", page.Field("uxApplicantName"))
         Assert.Null(page.Field("ShippingDocument"))
-        Assert.Equal("DOC-" & refNo, FindRow(page, refNo)(10))
+        Dim row As List(Of String) = FindRow(page, refNo)
+        Assert.Equal({"1002", "DOC-" & refNo}, {row(3), row(10)})
     End Sub
 
     <Fact>

@@ -254,7 +254,6 @@ Public Class SG_SGApplication
     Protected Sub uxSearch_Click(sender As Object, e As EventArgs) Handles uxSearch.Click
         uxSGApplicationMV.SetActiveView(uxSearchView)
         DisableMenuRadio()
-        Dim accessOptions As New AdDataAccessOptions
         Dim ds As DataSet
         Try
             Dim client As RequestClient = New RequestClient()
@@ -275,7 +274,6 @@ Public Class SG_SGApplication
     End Sub
 
     Private Sub LoadSGApplicationDetails()
-        Dim _accessOptions As New Dictionary(Of String, Object)
         Dim _ds As New DataSet
         Try
             If Not (Request.QueryString("sgid") Is Nothing) Then
@@ -363,7 +361,7 @@ Public Class SG_SGApplication
                     End If
 
                     If Not String.IsNullOrEmpty(dt.Rows(0).Item("GoodsAmount").ToString()) Then
-                        uxGoodsAmount.Text = (Convert.ToDouble((dt.Rows(0).Item("GoodsAmount")))).ToString("##.#0")
+                        uxGoodsAmount.Text = Convert.ToDouble(dt.Rows(0).Item("GoodsAmount")).ToString("##.#0")
                     Else
                         uxGoodsAmount.Text = String.Empty
                     End If
